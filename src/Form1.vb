@@ -484,7 +484,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox1.Click
+    Private Sub PictureBox1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox1.Click
         Try
             ' Any failure, such as no mail handler being registered, is ignored.
             System.Diagnostics.Process.Start("mailto:wlan.support@campus-help.example")
