@@ -48,12 +48,12 @@ Public Class Form1
         Dim x509store As New System.Security.Cryptography.X509Certificates.X509Store(Security.Cryptography.X509Certificates.StoreName.Root, Security.Cryptography.X509Certificates.StoreLocation.LocalMachine)
         Try
             x509store.Open(Security.Cryptography.X509Certificates.OpenFlags.ReadOnly)
-            Dim collection As New Security.Cryptography.X509Certificates.X509Certificate2Collection
+            Dim collection As Security.Cryptography.X509Certificates.X509Certificate2Collection
             ' validOnly is True, so a certificate that does not validate counts as not installed
             ' and gets added again.
             collection = x509store.Certificates.Find(Security.Cryptography.X509Certificates.X509FindType.FindByIssuerName, "AddTrust External CA Root", True)
             For Each cert As Security.Cryptography.X509Certificates.X509Certificate2 In collection
-                Cert_Issuer = (cert.Issuer.ToString)
+                Cert_Issuer = cert.Issuer
             Next
         Catch ex As Exception
             RichTextBox2.AppendText("No cert installed" + ex.Message & vbCrLf)
@@ -236,22 +236,20 @@ Public Class Form1
             ' so far.
             p.WaitForExit(3000)
         Catch ex As Exception
-            RichTextBox2.AppendText("ERROR: " & ex.Message + "" & vbCrLf)
+            RichTextBox2.AppendText("ERROR: " & ex.Message & vbCrLf)
             Exit Sub
         End Try
         Try
             If Not Dir(temp_location & guidfile) = "" Then
-                Dim Archive As String
-                Archive = temp_location & guidfile
-                Dim objReader As New System.IO.StreamReader(Archive)
+                Dim objReader As New System.IO.StreamReader(temp_location & guidfile)
                 GUID = objReader.ReadLine
                 objReader.Close()
                 Dim linesplit() As String
                 ' Only the text between the first and second colon is kept, with spaces removed:
-                ' "GUID : {AB}" gives "{AB}". An empty file makes ReadLine return Nothing,
-                ' ToString then fails, the error is swallowed and GUID stays Nothing, which
+                ' "GUID : {AB}" gives "{AB}". An empty file makes ReadLine return Nothing, so
+                ' there is no second part, the error is swallowed and GUID stays Nothing, which
                 ' run_process_XP treats as no card.
-                linesplit = Strings.Split(GUID.ToString, ":")
+                linesplit = Strings.Split(GUID, ":")
                 GUID = Replace(linesplit(1), " ", "")
             Else
                 Exit Sub
